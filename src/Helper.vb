@@ -20,7 +20,7 @@ Public Module Helper
     End Sub
 
     Public Function GetCarLivery(veh As Vehicle) As Integer
-        Return [Function].Call(Of Integer)("SET_CAR_LIVERY", veh)
+        Return [Function].Call(Of Integer)("GET_CAR_LIVERY", veh)
     End Function
 
     Public Function MissionFlag() As Boolean
