@@ -55,7 +55,7 @@ Public Class UIHelperTests
         ShowHelp("C")
         ClearHelp()
         Sees({"DISPLAY_HELP_TEXT_THIS_FRAME", "A", False}, {"LOAD_ADDITIONAL_TEXT", "STRING", 99}, {"PRINT_HELP_FOREVER_WITH_STRING", "B", "STRING"},
-             {"DISPLAY_TEXT", "C"}, {"CLEAR_HELP"})
+             {"PRINT_HELP", "C"}, {"CLEAR_HELP"})
     End Sub
 
     <Fact>

@@ -76,7 +76,7 @@ Public Module UIHelper
     End Sub
 
     Public Sub ShowHelp(gxt As String)
-        [Function].Call("DISPLAY_TEXT", gxt)
+        [Function].Call("PRINT_HELP", gxt)
     End Sub
 
     Public Sub ClearHelp()
