@@ -48,10 +48,10 @@ Public Module UIHelper
 
     Private Function DrawText(pos As PointF, text As String) As Single
         ' The width is measured before drawing and returned. DrawUIText ignores it.
-        Dim num As Single = [Function].Call(Of Single)("GET_STRING_WIDTH_WITH_STRING", "STRING", text)
+        Dim width As Single = [Function].Call(Of Single)("GET_STRING_WIDTH_WITH_STRING", "STRING", text)
 
         [Function].Call("DISPLAY_TEXT_WITH_LITERAL_STRING", pos.X, pos.Y, "STRING", text)
-        Return num
+        Return width
     End Function
 
     Public Sub DrawUIText(type As Integer, pos As PointF, text As String, font As Integer)
