@@ -6,7 +6,7 @@ Namespace UI
 Public Module UIHelper
     Private helpFont As New GTA.Font(0.5, FontScaling.FontSize)
 
-    Public Sub DrawUIRect(pos As PointF, size As SizeF, color As System.Drawing.Color)
+    Public Sub DrawUIRect(pos As PointF, size As SizeF, color As Color)
         [Function].Call("DRAW_RECT", pos.X, pos.Y, size.Width, size.Height, color.R, color.G, color.B, color.A)
     End Sub
 
@@ -15,7 +15,7 @@ Public Module UIHelper
         Return [Function].Call(Of Integer)("GET_TEXTURE", txd, texture)
     End Function
 
-    Public Sub DrawUISprite(txd As Integer, pos As PointF, size As SizeF, rot As Single, color As Drawing.Color)
+    Public Sub DrawUISprite(txd As Integer, pos As PointF, size As SizeF, rot As Single, color As Color)
         [Function].Call("DRAW_SPRITE", txd, pos.X, pos.Y, size.Width, size.Height, rot, color.R, color.G, color.B, color.A)
     End Sub
 
@@ -24,7 +24,7 @@ Public Module UIHelper
     ''' background, 2 drop shadow, 3 edge. Any other value gives plain text. These settings feed the
     ''' text draw that follows, so this must run before DrawText.
     ''' </summary>
-    Private Sub SetUpDraw(type As Integer, size As SizeF, color As System.Drawing.Color, font As Integer)
+    Private Sub SetUpDraw(type As Integer, size As SizeF, color As Color, font As Integer)
         [Function].Call("SET_TEXT_FONT", font)
         [Function].Call("SET_TEXT_BACKGROUND", 0)
         [Function].Call("SET_TEXT_DROPSHADOW", 0, 0, 0, 0, 255)
@@ -56,7 +56,7 @@ Public Module UIHelper
 
     Public Sub DrawUIText(type As Integer, pos As PointF, text As String, font As Integer)
         ' Fixed 0.28 scale and opaque off-white text (A=255, R=255, G=255, B=240).
-        SetUpDraw(type, New SizeF(0.28, 0.28), System.Drawing.Color.FromArgb(255, 255, 255, 240), font)
+        SetUpDraw(type, New SizeF(0.28, 0.28), Color.FromArgb(255, 255, 255, 240), font)
         DrawText(pos, text)
     End Sub
 
